@@ -1,5 +1,4 @@
 Public Class Module1Test
-    ' Runs Main as the program starts it, closes each box it shows and checks the boxes' texts.
     <Theory>
     <InlineData(Nothing, "You have connected to Stand-in DC supply 1.0|Voltage value before the trigger = 3" & vbCrLf & "Voltage value after the trigger = 5")>
     <InlineData("GPIB0::6::INSTR", "No instrument answers at GPIB0::5::INSTR")>

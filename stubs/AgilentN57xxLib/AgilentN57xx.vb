@@ -4,17 +4,13 @@ Public Enum AgilentN57xxMeasureTypeEnum
 End Enum
 
 Public Class AgilentN57xx
-    Public ReadOnly InstrumentManufacturer As String = "Stand-in"
-    Public ReadOnly InstrumentModel As String = "DC supply"
-    Public ReadOnly InstrumentFirmwareRevision As String = "1.0"
+    Public ReadOnly InstrumentManufacturer As String = "Stand-in", InstrumentModel As String = "DC supply", InstrumentFirmwareRevision As String = "1.0"
     Public ReadOnly Identity As AgilentN57xx = Me, Utility As AgilentN57xx = Me
     Public ReadOnly Output As New AgilentN57xxOutput
-    Public ReadOnly Trigger As New AgilentN57xxTrigger(Output)
+    Public ReadOnly Trigger As New AgilentN57xxTrigger With {.Output = Output}
 
     Public Sub Initialize(ResourceName As String, IdQuery As Boolean, Reset As Boolean, OptionString As String)
-        If ResourceName <> If(Environment.GetEnvironmentVariable("STANDIN_ADDRESS"), "GPIB0::5::INSTR") Then
-            Throw New ArgumentException("No instrument answers at " & ResourceName)
-        End If
+        If ResourceName <> If(Environment.GetEnvironmentVariable("STANDIN_ADDRESS"), "GPIB0::5::INSTR") Then Throw New ArgumentException("No instrument answers at " & ResourceName)
         If Reset Then Me.Reset()
     End Sub
 
@@ -40,12 +36,7 @@ End Class
 
 Public Class AgilentN57xxTrigger
     Public VoltageLevel As Double
-    Friend Armed As Boolean
-    Private ReadOnly Output As AgilentN57xxOutput
-
-    Friend Sub New(Output As AgilentN57xxOutput)
-        Me.Output = Output
-    End Sub
+    Friend Armed As Boolean, Output As AgilentN57xxOutput
 
     Public Sub Initiate()
         Armed = True
