@@ -3,9 +3,10 @@ Module Module1
     <STAThread()> _
     Sub Main()
 
+        Dim ivi As AgilentN57xxLib.AgilentN57xx = Nothing
         Try
             ' Create a new IviDCPwr instrument
-            Dim ivi As New AgilentN57xxLib.AgilentN57xx
+            ivi = New AgilentN57xxLib.AgilentN57xx
 
             'Initialize the instrument
             ivi.Initialize("GPIB0::5::INSTR", True, True, "")
@@ -55,6 +56,7 @@ Module Module1
         Catch ex As Exception
 
             MsgBox(ex.Message)
+            If ivi IsNot Nothing AndAlso ivi.Initialized Then ivi.Close()
 
         End Try
 

@@ -17,7 +17,6 @@ Public Class Module1Test
             Next
             Thread.Sleep(100)
         End While
-        Environment.SetEnvironmentVariable("STANDIN_ADDRESS", Nothing)
         Assert.Equal(expected, String.Join("|", texts))
     End Sub
 End Class

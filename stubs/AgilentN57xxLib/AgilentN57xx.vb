@@ -8,9 +8,11 @@ Public Class AgilentN57xx
     Public ReadOnly Identity As AgilentN57xx = Me, Utility As AgilentN57xx = Me
     Public ReadOnly Output As New AgilentN57xxOutput
     Public ReadOnly Trigger As New AgilentN57xxTrigger With {.Output = Output}
+    Public Initialized As Boolean
 
     Public Sub Initialize(ResourceName As String, IdQuery As Boolean, Reset As Boolean, OptionString As String)
         If ResourceName <> If(Environment.GetEnvironmentVariable("STANDIN_ADDRESS"), "GPIB0::5::INSTR") Then Throw New ArgumentException("No instrument answers at " & ResourceName)
+        Initialized = True
         If Reset Then Me.Reset()
     End Sub
 
@@ -22,6 +24,7 @@ Public Class AgilentN57xx
     End Sub
 
     Public Sub Close()
+        Initialized = False
     End Sub
 End Class
 
