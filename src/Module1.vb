@@ -37,7 +37,7 @@ Module Module1
 
             ' The first reading is saved as text here because the next measurement overwrites
             ' measuredVoltage.
-            Dim msg As String = "Voltage value before the trigger = " & CStr(measuredVoltage)
+            Dim msg As String = "Voltage value before the trigger = " & measuredVoltage
 
             'Send a trigger
             ivi.Trigger.Initiate()
@@ -49,7 +49,7 @@ Module Module1
             'Measure the voltage
             measuredVoltage = ivi.Output.Measure(AgilentN57xxLib.AgilentN57xxMeasureTypeEnum.AgilentN57xxMeasureTypeVoltageAverage)
 
-            MsgBox(msg & vbCrLf & "Voltage value after the trigger = " & CStr(measuredVoltage))
+            MsgBox(msg & vbCrLf & "Voltage value after the trigger = " & measuredVoltage)
 
             ivi.Close()
 
